@@ -1,0 +1,127 @@
+Imports System.Reflection
+
+''' <summary>
+''' What the tests share: the host stand-in (stubs/install-host.sh) installed once into a
+''' temporary folder with the folders Materiali and Solai only, and registered in a registry of
+''' the run's own (Mono reads MONO_REGISTRY_PATH once a process); the cmd.exe stand-in on PATH;
+''' the program shown as MainForm, or started as a user starts it; the answers to its dialogs.
+''' </summary>
+Public Class HostFixture
+    Implements IDisposable
+
+    Public Shared ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "tremuri-tests-" & Guid.NewGuid().ToString("N"))
+    Public Shared ReadOnly HostPath As String = Path.Combine(Root, "host")
+
+    Public Shared ReadOnly Property RepoRoot As String
+        Get
+            Dim dir = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+            Do Until File.Exists(Path.Combine(dir.FullName, "stubs", "install-host.sh"))
+                dir = dir.Parent
+            Loop
+            Return dir.FullName
+        End Get
+    End Property
+
+    Public Sub New()
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Root, "registry"))
+        Environment.SetEnvironmentVariable("PATH", Path.Combine(RepoRoot, "stubs") & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        InstallHost(True, HostPath, "Materiali", "Solai")
+    End Sub
+
+    ''' <summary>Runs the host stand-in; register False leaves the registry as it is.</summary>
+    Public Shared Sub InstallHost(register As Boolean, folder As String, ParamArray cartelle As String())
+        Dim args = String.Join(" ", {Path.Combine(RepoRoot, "stubs", "install-host.sh"), folder}.Concat(cartelle).Select(Function(a) """" & a & """"))
+        Dim info As New ProcessStartInfo("sh", args) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        If Not register Then info.EnvironmentVariables.Remove("MONO_REGISTRY_PATH")
+        Using p = Process.Start(info)
+            p.WaitForExit()
+            Assert.Equal(0, p.ExitCode)
+        End Using
+    End Sub
+
+    ''' <summary>MainForm as Main shows it, its Load done and its grid painted.</summary>
+    Public Shared Function ShowMainForm() As MainForm
+        Dim form As New MainForm()
+        form.Show()
+        Pump()
+        Return form
+    End Function
+
+    ''' <summary>Drops a shown MainForm without closing it: closing ends the process.</summary>
+    Public Shared Sub Discard(form As MainForm)
+        form.Dispose()
+        Pump()
+    End Sub
+
+    Public Shared Sub Pump()
+        For i = 1 To 10
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Next
+    End Sub
+
+    Public Shared Function Actions(form As MainForm) As String()
+        form.DgvLib.Refresh()
+        Return form.DgvLib.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Action").Value)).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Runs action while a timer answers every message box it opens; gives back their texts.
+    ''' </summary>
+    Public Shared Function Answering(answer As DialogResult, action As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList()
+                                           texts.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(box)).Trim())
+                                           box.DialogResult = answer
+                                       Next
+                                   End Sub
+            timer.Start()
+            action()
+        End Using
+        Return texts
+    End Function
+
+    ''' <summary>A copy of the built program in a folder of its own, its Lingua set.</summary>
+    Public Shared Function CopyOfProgram(lingua As String) As String
+        Dim dir = Path.Combine(Root, "app-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim bin = AppDomain.CurrentDomain.BaseDirectory
+        For Each f In Directory.GetFiles(bin, "TreMuriLibrariesManager.exe*").Concat(Directory.GetFiles(bin, "System.*.dll"))
+            File.Copy(f, Path.Combine(dir, Path.GetFileName(f)))
+        Next
+        Dim config = Path.Combine(dir, "TreMuriLibrariesManager.exe.config")
+        File.WriteAllText(config, File.ReadAllText(config).Replace("<value>it-IT</value>", "<value>" & lingua & "</value>"))
+        Return dir
+    End Function
+
+    Public Shared Function StartProgram(dir As String) As Process
+        Return Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(dir, "TreMuriLibrariesManager.exe") & """") With {.UseShellExecute = False})
+    End Function
+
+    ''' <summary>Polls condition for up to 30 s.</summary>
+    Public Shared Function WaitFor(condition As Func(Of Boolean)) As Boolean
+        For i = 1 To 150
+            If condition() Then Return True
+            Threading.Thread.Sleep(200)
+        Next
+        Return False
+    End Function
+
+    Public Shared Function WindowShown(title As String) As Boolean
+        Using p = Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ""^" & title & "$""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            p.WaitForExit()
+            Return p.ExitCode = 0
+        End Using
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Root, True)
+    End Sub
+End Class
+
+<CollectionDefinition("Host")>
+Public Class HostCollection
+    Implements ICollectionFixture(Of HostFixture)
+End Class

@@ -1,0 +1,30 @@
+''' <summary>The built program started as a user starts it, with its own config.</summary>
+<Collection("Host")>
+Public Class StartTests
+
+    <Fact>
+    Public Sub Start_opens_MainForm_titled_AppTitle_and_extracts_the_libraries_beside_the_exe()
+        Dim dir = HostFixture.CopyOfProgram("it-IT")
+        Dim temp = Path.Combine(dir, "ResourcesTemp")
+        Using app = HostFixture.StartProgram(dir)
+            Try
+                Assert.True(HostFixture.WaitFor(Function() HostFixture.WindowShown("Aggiornamento Librerie 3Muri")))
+                Assert.True(HostFixture.WaitFor(Function() Directory.Exists(temp) AndAlso Directory.GetFiles(temp).Length = 3))
+                Assert.Equal({"LibMurature.xml", "LibRinforzi.xml", "LibSolai.xml"}, Directory.GetFiles(temp).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(n) n))
+            Finally
+                app.Kill()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Lingua_en_US_in_the_config_gives_the_English_title()
+        Using app = HostFixture.StartProgram(HostFixture.CopyOfProgram("en-US"))
+            Try
+                Assert.True(HostFixture.WaitFor(Function() HostFixture.WindowShown("3Muri Libraries Updater")))
+            Finally
+                app.Kill()
+            End Try
+        End Using
+    End Sub
+End Class
