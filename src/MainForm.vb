@@ -267,7 +267,7 @@ Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ButtonConferma_Click(sender As Object, e As EventArgs)
+    Private Sub ButtonConferma_Click(sender As Object, e As EventArgs) Handles ButtonConferma.Click
         Dim msgResult As String
         Try
             Cursor.Current = Cursors.WaitCursor
