@@ -137,9 +137,10 @@ Module ModStarter
             If mFolderBrowserDialog.ShowDialog = DialogResult.OK AndAlso Not String.IsNullOrWhiteSpace(mFolderBrowserDialog.SelectedPath) Then
                 InstallationPath = mFolderBrowserDialog.SelectedPath
 
-                ' Flags from the previous root are cleared first. Only Cartella_Esiste is reset
-                ' here; Gia_Installata is not.
+                ' Flags from the previous root are cleared first; this scan and RunStarter's set
+                ' them again for the new root.
                 LibrariesList.ForEach(Sub(mLib As Libreria) mLib.Cartella_Esiste = False)
+                LibrariesList.ForEach(Sub(mLib As Libreria) mLib.Gia_Installata = False)
                 RootDirectories = Directory.GetDirectories(InstallationPath).ToList
                 If RootDirectories.Count > 0 Then
                     For Each directoryName As String In RootDirectories

@@ -66,14 +66,19 @@ Public Class HostFixture
     End Function
 
     ''' <summary>
-    ''' Runs action while a timer answers every message box it opens; gives back their texts.
+    ''' Runs action while a timer answers every dialog it opens, as a user would: a message box
+    ''' with answer; a folder dialog with answer, having chosen folder first. Gives back the
+    ''' message boxes' texts and the folder dialogs' titles.
     ''' </summary>
-    Public Shared Function Answering(answer As DialogResult, action As Action) As List(Of String)
+    Public Shared Function Answering(answer As DialogResult, action As Action, Optional folder As String = Nothing) As List(Of String)
         Dim texts As New List(Of String)
         Using timer As New Timer With {.Interval = 100}
             AddHandler timer.Tick, Sub()
                                        For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList()
-                                           texts.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(box)).Trim())
+                                           Dim text = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(box)
+                                           Dim chooser = TryCast(box.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(box), FolderBrowserDialog)
+                                           If chooser IsNot Nothing AndAlso folder IsNot Nothing Then chooser.SelectedPath = folder
+                                           texts.Add(If(CStr(text), box.Text).Trim())
                                            box.DialogResult = answer
                                        Next
                                    End Sub

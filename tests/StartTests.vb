@@ -27,4 +27,23 @@ Public Class StartTests
             End Try
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Esci_ends_the_program_and_removes_ResourcesTemp()
+        Dim dir = HostFixture.CopyOfProgram("it-IT")
+        Dim temp = Path.Combine(dir, "ResourcesTemp")
+        Using app = HostFixture.StartProgram(dir)
+            Try
+                Assert.True(HostFixture.WaitFor(Function() HostFixture.WindowShown("Esci") AndAlso Directory.Exists(temp) AndAlso Directory.GetFiles(temp).Length = 3))
+                Using click = Process.Start(New ProcessStartInfo("sh", "-c ""xdotool mousemove --window $(xdotool search --onlyvisible --name '^Esci$' | head -n 1) 10 10 click 1""") With {.UseShellExecute = False})
+                    click.WaitForExit()
+                End Using
+                Assert.True(app.WaitForExit(30000))
+                Assert.Equal(0, app.ExitCode)
+                Assert.True(HostFixture.WaitFor(Function() Not Directory.Exists(temp)))
+            Finally
+                If Not app.HasExited Then app.Kill()
+            End Try
+        End Using
+    End Sub
 End Class
