@@ -4,7 +4,7 @@ Imports System.Reflection
 ''' What the tests share: the host stand-in (stubs/install-host.sh) installed once into a
 ''' temporary folder with the folders Materiali and Solai only, and registered in a registry of
 ''' the run's own (Mono reads MONO_REGISTRY_PATH once a process); the cmd.exe stand-in on PATH;
-''' the program shown as MainForm, or started as a user starts it; the answers to its dialogs.
+''' the program shown as MainForm; the answers to its dialogs.
 ''' </summary>
 Public Class HostFixture
     Implements IDisposable
@@ -86,39 +86,6 @@ Public Class HostFixture
             action()
         End Using
         Return texts
-    End Function
-
-    ''' <summary>A copy of the built program in a folder of its own, its Lingua set.</summary>
-    Public Shared Function CopyOfProgram(lingua As String) As String
-        Dim dir = Path.Combine(Root, "app-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(dir)
-        Dim bin = AppDomain.CurrentDomain.BaseDirectory
-        For Each f In Directory.GetFiles(bin, "TreMuriLibrariesManager.exe*").Concat(Directory.GetFiles(bin, "System.*.dll"))
-            File.Copy(f, Path.Combine(dir, Path.GetFileName(f)))
-        Next
-        Dim config = Path.Combine(dir, "TreMuriLibrariesManager.exe.config")
-        File.WriteAllText(config, File.ReadAllText(config).Replace("<value>it-IT</value>", "<value>" & lingua & "</value>"))
-        Return dir
-    End Function
-
-    Public Shared Function StartProgram(dir As String) As Process
-        Return Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(dir, "TreMuriLibrariesManager.exe") & """") With {.UseShellExecute = False})
-    End Function
-
-    ''' <summary>Polls condition for up to 30 s.</summary>
-    Public Shared Function WaitFor(condition As Func(Of Boolean)) As Boolean
-        For i = 1 To 150
-            If condition() Then Return True
-            Threading.Thread.Sleep(200)
-        Next
-        Return False
-    End Function
-
-    Public Shared Function WindowShown(title As String) As Boolean
-        Using p = Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ""^" & title & "$""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            p.WaitForExit()
-            Return p.ExitCode = 0
-        End Using
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
