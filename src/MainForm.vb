@@ -264,6 +264,7 @@ Public Class MainForm
             BindToList(DgvLib, LibrariesList)
 
         Catch ex As Exception
+            ShowErrorMsgBox(ex.Message, "", True)
         End Try
     End Sub
 
@@ -322,6 +323,9 @@ Public Class MainForm
                                           End If
                                       End With
                                   End Sub)
+            'AGGIORNO LISTA RISULTANDO LE NUOVE LIBRERIE INSTALLATE
+            RunStarter(False)
+            BindToList(DgvLib, LibrariesList)
         Catch ex As Exception
             msgResult = If(language <> "en-US",
                 "Installazione ibrerie fallita per il seguent motivo:" & vbCrLf &

@@ -112,7 +112,9 @@ Module ModCommonSharedMethods
             ' using a case-sensitive substring match.
             For Each kn As RegistryKey In regKey.GetSubKeyNames.Select(Function(keyName) regKey.OpenSubKey(keyName))
                 Dim displayName As String = TryCast(kn.GetValue("DisplayName"), String)
+                kn.Close()
                 If displayName IsNot Nothing AndAlso displayName.Contains(c_name) Then
+                    regKey.Close()
                     Return True
                 End If
             Next
@@ -128,7 +130,9 @@ Module ModCommonSharedMethods
         If regKey IsNot Nothing Then
             For Each kn As RegistryKey In regKey.GetSubKeyNames.Select(Function(keyName) regKey.OpenSubKey(keyName))
                 Dim displayName As String = TryCast(kn.GetValue("DisplayName"), String)
+                kn.Close()
                 If displayName IsNot Nothing AndAlso displayName.Contains(c_name) Then
+                    regKey.Close()
                     Return True
                 End If
             Next
@@ -156,7 +160,7 @@ Module ModCommonSharedMethods
             ModMsgDialogBoxes.ShowErrorMsgBox(Ex.Message, "", True)
             Return String.Empty
         Finally
-            Cursor.Current = Cursors.WaitCursor
+            Cursor.Current = Cursors.Default
             fileOpen.Dispose()
         End Try
     End Function
@@ -168,15 +172,15 @@ Module ModCommonSharedMethods
             ' verbatim. Any failure returns False.
             If IsValidImage(pEmbededFile) Then
                 Using ms As New System.IO.MemoryStream(pEmbededFile)
-                    Dim MEMORYIMAGE As System.Drawing.Bitmap = New Bitmap(ms)
-                    MEMORYIMAGE.Save(pExtracteFile)
+                    Using MEMORYIMAGE As System.Drawing.Bitmap = New Bitmap(ms)
+                        MEMORYIMAGE.Save(pExtracteFile)
+                    End Using
                 End Using
             Else
                 Dim ms As MemoryStream = New MemoryStream(pEmbededFile)
-                Dim fs As FileStream = New FileStream(pExtracteFile, FileMode.Create)
-                fs.Write(pEmbededFile, 0, pEmbededFile.Length)
-                fs.Close()
-                fs.Dispose()
+                Using fs As FileStream = New FileStream(pExtracteFile, FileMode.Create)
+                    fs.Write(pEmbededFile, 0, pEmbededFile.Length)
+                End Using
                 GC.Collect()
             End If
 
@@ -236,6 +240,7 @@ Module ModCommonSharedMethods
                 If subkey IsNot Nothing Then
                     Dim strDisplayName As String = TryCast(subkey.GetValue("DisplayName"), String)
                     sSwPath = TryCast(subkey.GetValue("InstallLocation"), String)
+                    subkey.Close()
                     isItThere = strDisplayName IsNot Nothing AndAlso strDisplayName.Contains(softwareName)
                     If isItThere Then
                         Exit For
@@ -247,6 +252,8 @@ Module ModCommonSharedMethods
         Catch ex As Exception
             InstallLocation = ""
             Return False
+        Finally
+            regkey?.Close()
         End Try
     End Function
 
@@ -341,7 +348,7 @@ Module ModCommonSharedMethods
     Private Function IsValidImage(bytes As Byte()) As Boolean
         Try
             Using ms = New MemoryStream(bytes)
-                System.Drawing.Image.FromStream(ms)
+                System.Drawing.Image.FromStream(ms).Dispose()
             End Using
         Catch ex As ArgumentException
             Return False
@@ -356,15 +363,15 @@ Module ModCommonSharedMethods
 
         If IsValidImage(ByteEmbededResData) Then
             Using ms As New MemoryStream(ByteEmbededResData)
-                Dim MEMORYIMAGE As Bitmap = New Bitmap(ms)
-                MEMORYIMAGE.Save(stringEmbededResDestPath)
+                Using MEMORYIMAGE As Bitmap = New Bitmap(ms)
+                    MEMORYIMAGE.Save(stringEmbededResDestPath)
+                End Using
             End Using
         Else
             Dim ms1 As MemoryStream = New MemoryStream(ByteEmbededResData)
-            Dim fs As FileStream = New FileStream(stringEmbededResDestPath, FileMode.Create)
-            fs.Write(ByteEmbededResData, 0, ByteEmbededResData.Length)
-            fs.Close()
-            fs.Dispose()
+            Using fs As FileStream = New FileStream(stringEmbededResDestPath, FileMode.Create)
+                fs.Write(ByteEmbededResData, 0, ByteEmbededResData.Length)
+            End Using
         End If
 
     End Sub
@@ -425,9 +432,9 @@ Module ModCommonSharedMethods
                                     ' folder, title and description. "abc ==> f ==> t ==> d" gives
                                     ' Nome "abc.xml", because ".xml" is appended when missing. A
                                     ' line with fewer than four parts, such as a blank trailing
-                                    ' line, throws. The empty Catch below then drops the rest of
-                                    ' the list and keeps the entries already added.
+                                    ' line, is skipped and the lines after it are still read.
                                     Dim vt() As String = RigheInfoLibrerie(i).Split({"==>"}, StringSplitOptions.None)
+                                    If vt.Length < 4 Then Continue For
                                     LibrariesList.Add(New ModCommonSharedMethods.Libreria With {
                                                                                                     .Nome = If(vt(0).Trim.EndsWith(".xml"), vt(0).Trim, vt(0).Trim & ".xml"),
                                                                                                     .Cartella = vt(1).Trim,

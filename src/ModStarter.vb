@@ -79,7 +79,7 @@ Module ModStarter
     Public Sub DeleteDirectory2(ByVal path As String)
         For Each _Directory As String In Directory.GetDirectories(path)
             'Deletes the sub-directories
-            DeleteDirectory(_Directory)
+            DeleteDirectory2(_Directory)
         Next
         Try
             'Deletes the given directory, sometimes an IOException occurs, so we try it again.
@@ -145,10 +145,9 @@ Module ModStarter
                 If RootDirectories.Count > 0 Then
                     For Each directoryName As String In RootDirectories
                         LibrariesList.ForEach(Sub(mLib As Libreria)
-                                                  ' This is a case-insensitive suffix match, so a
-                                                  ' folder "OldLib" also marks a library whose
-                                                  ' Cartella is "Lib".
-                                                  If directoryName.ToLower.EndsWith(mLib.Cartella.ToLower) Then
+                                                  ' The folder's whole name must match Cartella,
+                                                  ' case-insensitively: "OldLib" does not mark "Lib".
+                                                  If directoryName.ToLower.EndsWith(Path.DirectorySeparatorChar & mLib.Cartella.ToLower) Then
                                                       mLib.Cartella_Esiste = True
                                                   End If
                                               End Sub)
@@ -197,7 +196,7 @@ Module ModStarter
             If RootDirectories.Count > 0 Then
                 For Each directoryName As String In RootDirectories
                     LibrariesList.ForEach(Sub(mLib As Libreria)
-                                              If directoryName.ToLower.EndsWith(mLib.Cartella.ToLower) Then
+                                              If directoryName.ToLower.EndsWith(Path.DirectorySeparatorChar & mLib.Cartella.ToLower) Then
                                                   mLib.Cartella_Esiste = True
                                               End If
                                               ' The library's file counts as installed if it is in
