@@ -165,20 +165,20 @@ Module ModCommonSharedMethods
         End Try
     End Function
 
-    Private Function ClyExtractEmbededFile(pEmbededFile As Byte(), pExtracteFile As String) As Boolean
+    Private Function ClyExtractEmbededFile(pEmbededFile As Byte(), pExtractedFile As String) As Boolean
         Try
-            If System.IO.File.Exists(pExtracteFile) Then System.IO.File.Delete(pExtracteFile)
+            If System.IO.File.Exists(pExtractedFile) Then System.IO.File.Delete(pExtractedFile)
             ' Image bytes are decoded and saved through Bitmap. All other bytes are written
             ' verbatim. Any failure returns False.
             If IsValidImage(pEmbededFile) Then
                 Using ms As New System.IO.MemoryStream(pEmbededFile)
                     Using MEMORYIMAGE As System.Drawing.Bitmap = New Bitmap(ms)
-                        MEMORYIMAGE.Save(pExtracteFile)
+                        MEMORYIMAGE.Save(pExtractedFile)
                     End Using
                 End Using
             Else
                 Dim ms As MemoryStream = New MemoryStream(pEmbededFile)
-                Using fs As FileStream = New FileStream(pExtracteFile, FileMode.Create)
+                Using fs As FileStream = New FileStream(pExtractedFile, FileMode.Create)
                     fs.Write(pEmbededFile, 0, pEmbededFile.Length)
                 End Using
                 GC.Collect()
@@ -234,9 +234,9 @@ Module ModCommonSharedMethods
 
             keyList = regkey.GetSubKeyNames.ToList
             If keyList.Count = 0 Then Return False
-            For Each string1 As String In keyList
+            For Each subKeyName As String In keyList
                 'If subkey is null, then ignore it
-                Dim subkey As RegistryKey = regkey.OpenSubKey(string1)
+                Dim subkey As RegistryKey = regkey.OpenSubKey(subKeyName)
                 If subkey IsNot Nothing Then
                     Dim strDisplayName As String = TryCast(subkey.GetValue("DisplayName"), String)
                     sSwPath = TryCast(subkey.GetValue("InstallLocation"), String)
@@ -405,11 +405,11 @@ Module ModCommonSharedMethods
 
             ' tryParents True falls back to the parent and neutral resources when the UI culture
             ' has no set of its own.
-            Dim resources1 As System.Resources.ResourceSet = My.Resources.ResourceManager.GetResourceSet(CultureInfo.CurrentUICulture, True, True)
+            Dim embeddedResources As System.Resources.ResourceSet = My.Resources.ResourceManager.GetResourceSet(CultureInfo.CurrentUICulture, True, True)
 
-            If Not IsNothing(resources1) Then
+            If Not IsNothing(embeddedResources) Then
 
-                For Each el As DictionaryEntry In resources1
+                For Each el As DictionaryEntry In embeddedResources
 
                     Try
                         ' Only "en-US" selects the English list. Any other language value uses the
@@ -463,17 +463,17 @@ Module ModCommonSharedMethods
 
                 EmbededLibrariesFiles = New Dictionary(Of String, String)
 
-                For Each el As DictionaryEntry In resources1
+                For Each el As DictionaryEntry In embeddedResources
                     Try
 
-                        Dim ErsourceKey As String = el.Key.ToString
+                        Dim ResourceKey As String = el.Key.ToString
                         ' Every other string resource, including the language lists, is tried as
                         ' XML. One that fails to parse or save is skipped by the empty Catch and
                         ' gets no dictionary entry.
                         If el.Key.ToString = "ListaLibrerie" Then Continue For
                         If el.Value.GetType.Name <> "String" Then Continue For
 
-                        Dim stringEmbededResDestPath As String = Path.Combine(ResourcesTempPath, ErsourceKey & ".xml")
+                        Dim stringEmbededResDestPath As String = Path.Combine(ResourcesTempPath, ResourceKey & ".xml")
 
                         If File.Exists(stringEmbededResDestPath) Then File.Delete(stringEmbededResDestPath)
 
@@ -486,7 +486,7 @@ Module ModCommonSharedMethods
 
                         xDoc.Save(stringEmbededResDestPath)
 
-                        EmbededLibrariesFiles.Add(ErsourceKey & ".xml", stringEmbededResDestPath)
+                        EmbededLibrariesFiles.Add(ResourceKey & ".xml", stringEmbededResDestPath)
 
                     Catch ex As Exception
 
