@@ -124,9 +124,9 @@ Public Class MainForm
                     Try
                         Msgrisultato = If(language <> "en-US",
                             "Conferma l'aggiunta della libreria " & """" & [Lib].Titolo & """" & vbCrLf &
-                            "al programma " & "3Muri_x64" & "?",
+                            "al programma " & TreMuri & "?",
                             "Confirm adding the library " & """" & [Lib].Titolo & """" & vbCrLf &
-                            "to the program " & "3Muri_x64" & "?")
+                            "to the program " & TreMuri & "?")
                         If WarningYesNoResBox($"{Msgrisultato}", "", True) = MsgBoxResult.Yes Then
 
                             ' Overwrite is True, so adding and updating perform the same copy and
@@ -157,9 +157,9 @@ Public Class MainForm
                     Try
                         Msgrisultato = If(language <> "en-US",
                             "Conferma l'aggiornamento della libreria " & """" & [Lib].Titolo & """" & vbCrLf &
-                            "per il programma " & "3Muri_x64" & "?",
+                            "per il programma " & TreMuri & "?",
                             "Confirm the library update " & """" & [Lib].Titolo & """" & vbCrLf &
-                            "for the program " & "3Muri_x64" & "?")
+                            "for the program " & TreMuri & "?")
                         If WarningYesNoResBox(Msgrisultato, "", True) = MsgBoxResult.Yes Then
 
                             My.Computer.FileSystem.CopyFile(SourceFile, DestFile, True)

@@ -103,7 +103,7 @@ Module ModCommonSharedMethods
     Private Function CheckInstalled(ByVal c_name As String) As Boolean
 
         Dim regKey As Microsoft.Win32.RegistryKey
-        Dim strKey As String = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall"
+        Dim strKey As String = X86UnInstallRegKey
 
         regKey = Registry.LocalMachine.OpenSubKey(strKey)
 
@@ -123,7 +123,7 @@ Module ModCommonSharedMethods
 
         End If
 
-        strKey = "SOFTWARE\Wow6432Node\Microsoft\Windows\CurrentVersion\Uninstall"
+        strKey = X64UnInstallRegKey
 
         regKey = Registry.LocalMachine.OpenSubKey(strKey)
 

@@ -175,13 +175,13 @@ Module ModStarter
                     Application.Exit()
                     Exit Sub
                 End If
-                Is3MuriInstalled = IsSoftwareInstalled("3Muri_x64", InstallationPath)
+                Is3MuriInstalled = IsSoftwareInstalled(TreMuri, InstallationPath)
                 If Not Is3MuriInstalled Then
                     If language = "en-US" Then
-                        mWarningString = """" & "3Muri_x64" & """ is not properly installed on this machine." & vbNewLine &
+                        mWarningString = """" & TreMuri & """ is not properly installed on this machine." & vbNewLine &
                     "This procedure will be aborted."
                     Else
-                        mWarningString = """" & "3Muri_x64" & """" & " non risulta correttamente installato su questa macchina." & vbNewLine &
+                        mWarningString = """" & TreMuri & """" & " non risulta correttamente installato su questa macchina." & vbNewLine &
                     "Questa procedura verrà interrotta."
                     End If
                     ShowWarningMsgBox(mWarningString)
