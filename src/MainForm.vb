@@ -127,7 +127,7 @@ Public Class MainForm
                             "al programma " & TreMuri & "?",
                             "Confirm adding the library " & """" & [Lib].Titolo & """" & vbCrLf &
                             "to the program " & TreMuri & "?")
-                        If WarningYesNoResBox($"{Msgrisultato}", "", True) = MsgBoxResult.Yes Then
+                        If WarningYesNoResBox(Msgrisultato, "", True) = MsgBoxResult.Yes Then
 
                             ' Overwrite is True, so adding and updating perform the same copy and
                             ' differ only in their messages.

@@ -177,7 +177,6 @@ Module ModCommonSharedMethods
                     End Using
                 End Using
             Else
-                Dim ms As MemoryStream = New MemoryStream(pEmbededFile)
                 Using fs As FileStream = New FileStream(pExtractedFile, FileMode.Create)
                     fs.Write(pEmbededFile, 0, pEmbededFile.Length)
                 End Using
@@ -368,7 +367,6 @@ Module ModCommonSharedMethods
                 End Using
             End Using
         Else
-            Dim ms1 As MemoryStream = New MemoryStream(ByteEmbededResData)
             Using fs As FileStream = New FileStream(stringEmbededResDestPath, FileMode.Create)
                 fs.Write(ByteEmbededResData, 0, ByteEmbededResData.Length)
             End Using
@@ -381,8 +379,6 @@ Module ModCommonSharedMethods
     ''' for. The file must already be extracted there, or LoadFrom throws.
     ''' </summary>
     Public Function CurrentDomain_AssemblyResolve1(ByVal sender As Object, ByVal args As ResolveEventArgs) As [Assembly]
-        Dim thisAssembly As [Assembly] = [Assembly].GetExecutingAssembly()
-        Dim names As AssemblyName() = thisAssembly.GetReferencedAssemblies()
         Return [Assembly].LoadFrom(StrMicrosoft_WindowsAPICodePack_Shell)
     End Function
 
@@ -391,8 +387,6 @@ Module ModCommonSharedMethods
     ''' Same as above, but always returns the base CodePack assembly.
     ''' </summary>
     Public Function CurrentDomain_AssemblyResolve2(ByVal sender As Object, ByVal args As ResolveEventArgs) As [Assembly]
-        Dim thisAssembly As [Assembly] = [Assembly].GetExecutingAssembly()
-        Dim names As AssemblyName() = thisAssembly.GetReferencedAssemblies()
         Return [Assembly].LoadFrom(StrMicrosoft_WindowsAPICodePackPath)
     End Function
 
@@ -416,8 +410,6 @@ Module ModCommonSharedMethods
                         ' Italian one.
                         LibrerieString = If(language = "en-US", "ListaLibrerie_Eng", "ListaLibrerie_Ita")
                         If el.Key.ToString = LibrerieString AndAlso el.Value.GetType.Name = "String" Then
-
-                            Dim stringEmbededResDestPath As String = Path.Combine(ResourcesTempPath, LibrerieString & ".sta")
 
                             ' Splits only on Environment.NewLine (CRLF). Text with bare LF comes
                             ' back as one line, so Count is 1 and no list is built.

@@ -34,7 +34,7 @@ Module ModStarter
                 ' choice waits 3 seconds, answers Y on its own and only then runs Del, so no user
                 ' input is needed. Process.Start does not wait, so the file may still exist when
                 ' this method returns.
-                .Arguments = If("/C choice /C Y /N /D Y /T 3 & Del """ & mExecutablePath & """", "")
+                .Arguments = "/C choice /C Y /N /D Y /T 3 & Del """ & mExecutablePath & """"
                 .WindowStyle = ProcessWindowStyle.Hidden
                 .CreateNoWindow = True
                 .UseShellExecute = True
@@ -65,7 +65,7 @@ Module ModStarter
         With Psi
             ' rd /s /q removes the whole tree without asking; the quotes keep paths with spaces as
             ' one argument.
-            .Arguments = If("/C rd /s /q """ & target_dir & """", "")
+            .Arguments = "/C rd /s /q """ & target_dir & """"
             .WindowStyle = ProcessWindowStyle.Hidden
             .CreateNoWindow = True
             .UseShellExecute = True
