@@ -139,8 +139,10 @@ Module ModStarter
 
                 ' Flags from the previous root are cleared first; this scan and RunStarter's set
                 ' them again for the new root.
-                LibrariesList.ForEach(Sub(mLib As Libreria) mLib.Cartella_Esiste = False)
-                LibrariesList.ForEach(Sub(mLib As Libreria) mLib.Gia_Installata = False)
+                LibrariesList.ForEach(Sub(mLib As Libreria)
+                                          mLib.Cartella_Esiste = False
+                                          mLib.Gia_Installata = False
+                                      End Sub)
                 RootDirectories = Directory.GetDirectories(InstallationPath).ToList
                 If RootDirectories.Count > 0 Then
                     For Each directoryName As String In RootDirectories
